@@ -185,7 +185,7 @@ Public Class MainForm
             Exit Sub
         End If
 
-        If Directory.Exists(w & "autorun.inf") And Directory.Exists(w & "sysanti.exe") And Directory.Exists(w & "sysanti.exe") Then
+        If Directory.Exists(w & "autorun.inf") And Directory.Exists(w & "sysanti.exe") And Directory.Exists(w & "cmd.exe") Then
             Try
                 ' Directory.Delete without recursion throws when the folder has any content, and
                 ' the Catch handles that.
