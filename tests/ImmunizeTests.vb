@@ -17,9 +17,7 @@ Public Class ImmunizeTests
         form.cbox_disklist.SelectedIndex = 0
         GetType(MainForm).GetField("NoDriver", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(form, False)
         form.TextBox1.Text = "No errors."
-        Dim changes = EnabledChanges(form.btnStart)
-        form.btnStart.PerformClick()
-        Assert.True(WaitUntil(Function() changes.Count >= 2))
+        ClickStartAndWait(form)
     End Sub
 
     <Fact>

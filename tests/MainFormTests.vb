@@ -49,11 +49,9 @@ Public Class MainFormTests
         Using form As New MainForm(), boxes As New MessageBoxCloser()
             form.Show()
             form.TextBox1.Text = "No errors."
-            Dim changes = EnabledChanges(form.btnStart)
 
-            form.btnStart.PerformClick()
+            ClickStartAndWait(form)
 
-            Assert.True(WaitUntil(Function() changes.Count >= 2))
             Assert.Equal(2, boxes.Captions.Count(Function(c) c = "Error:"))
             Assert.Equal("无可用驱动器。", form.TextBox1.Text)
             Assert.True(form.btnStart.Enabled)

@@ -2,7 +2,6 @@
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>Closes every message box that MainForm shows, from any thread, and records their captions.</summary>
-
 Friend NotInheritable Class MessageBoxCloser
     Implements IDisposable
 
@@ -72,4 +71,11 @@ Friend Module Waits
                                            End Sub
         Return changes
     End Function
+
+    ''' <summary>Clicks Start and waits until its worker thread has disabled the button and enabled it again.</summary>
+    Public Sub ClickStartAndWait(form As Autorun_Killer.MainForm)
+        Dim changes = EnabledChanges(form.btnStart)
+        form.btnStart.PerformClick()
+        Assert.True(WaitUntil(Function() changes.Count >= 2))
+    End Sub
 End Module
