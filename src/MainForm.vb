@@ -146,20 +146,31 @@ Public Class MainForm
         End If
 
         '开始部分 ：获取盘符
-        Dim w As String = cbox_disklist.SelectedItem.ToString()
+        Dim w As String = Nothing
+        Try
+            w = cbox_disklist.SelectedItem.ToString()
 
-        '如果驱动器格式不是NTFS，则警告用户
-        If My.Computer.FileSystem.GetDriveInfo(w).DriveFormat <> "NTFS" Then
-            MessageBox.Show("请注意：" + vbCrLf + "您的驱动器文件系统不是NTFS，这将使其他软件可能有删除、更改免疫文件夹的权限！", "警告", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-        End If
+            '如果驱动器格式不是NTFS，则警告用户
+            If My.Computer.FileSystem.GetDriveInfo(w).DriveFormat <> "NTFS" Then
+                MessageBox.Show("请注意：" + vbCrLf + "您的驱动器文件系统不是NTFS，这将使其他软件可能有删除、更改免疫文件夹的权限！", "警告", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            End If
+        Catch ex As Exception
+            ' Nothing is selected while a rescan refills the list, and a drive that was removed or
+            ' is not ready cannot tell its format.
+            MessageBox.Show("No removable driver ready to use.", "Error:", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            TextBox1.Text = "无可用驱动器。"
+            showerrors()
+            btnStart.Enabled = True
+            Exit Sub
+        End Try
 
         '检查原有文件
         Label2.Text = "→ 检查原有文件"
         Label2.ForeColor = Color.Blue
 
         ' w is the combo item, such as "E:\", so w & "autorun.inf" gives "E:\autorun.inf". The
-        ' three files are deleted only when all three exist.
-        If File.Exists(w & "autorun.inf") And File.Exists(w & "sysanti.exe") And File.Exists(w & "cmd.exe") Then
+        ' three files are deleted when any of them exists: File.Delete passes over a missing one.
+        If File.Exists(w & "autorun.inf") Or File.Exists(w & "sysanti.exe") Or File.Exists(w & "cmd.exe") Then
             Try
                 File.Delete(w & "autorun.inf")
                 File.Delete(w & "sysanti.exe")
@@ -173,9 +184,9 @@ Public Class MainForm
                 Exit Sub
             End Try
         End If
-        ' Reached with both names still present as files when cmd.exe was absent, which skips the
-        ' delete above. The run stops here because CreateDirectory fails when a file of the same
-        ' name exists.
+        ' Reached with both names still present as files only when something made them again after
+        ' the delete above. The run stops here because CreateDirectory fails when a file of the
+        ' same name exists.
         If File.Exists(w & "autorun.inf") And File.Exists(w & "sysanti.exe") Then
             Label2.Text = "X 检查原有文件"
             Label2.ForeColor = Color.Red
@@ -237,42 +248,49 @@ Public Class MainForm
             Dim p1 As New Process()
             ' Win32 path handling strips trailing dots and treats nul as a device name, so
             ' ordinary tools cannot open or delete these subfolders, and a folder that still holds
-            ' them cannot be removed. These processes are started but never waited for, so the
-            ' Catch only sees launch failures, not md or cacls errors.
+            ' them cannot be removed. Each md is waited for, so the subfolders exist before cacls
+            ' below takes all rights away; cacls is not waited for. The Catch only sees launch
+            ' failures, not md or cacls errors.
             p1.StartInfo.Arguments = " /c md " & w & "\autorun.inf\undel...\ "
             p1.StartInfo.FileName = "cmd.exe"
             p1.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
             p1.Start()
+            p1.WaitForExit()
 
             Dim p2 As New Process()
             p2.StartInfo.Arguments = " /c md " & w & "\autorun.inf\nul\ "
             p2.StartInfo.FileName = "cmd.exe"
             p2.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
             p2.Start()
+            p2.WaitForExit()
 
             Dim p3 As New Process()
             p3.StartInfo.Arguments = " /c md " & w & "\SysAnti.exe\undel...\ "
             p3.StartInfo.FileName = "cmd.exe"
             p3.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
             p3.Start()
+            p3.WaitForExit()
 
             Dim p4 As New Process()
             p4.StartInfo.Arguments = " /c md " & w & "\SysAnti.exe\nul\ "
             p4.StartInfo.FileName = "cmd.exe"
             p4.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
             p4.Start()
+            p4.WaitForExit()
 
             Dim p5 As New Process()
             p5.StartInfo.Arguments = " /c md " & w & "\cmd.exe\undel...\ "
             p5.StartInfo.FileName = "cmd.exe"
             p5.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
             p5.Start()
+            p5.WaitForExit()
 
             Dim p6 As New Process()
             p6.StartInfo.Arguments = " /c md " & w & "\cmd.exe\nul\ "
             p6.StartInfo.FileName = "cmd.exe"
             p6.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
             p6.Start()
+            p6.WaitForExit()
 
             Dim p7 As New Process()
             ' cacls /P replaces the folder's access list so Everyone gets no access. echo y

@@ -20,9 +20,12 @@ Public Class ImmunizeTests
         ClickStartAndWait(form)
     End Sub
 
-    <Fact>
-    Public Sub StartImmunizesDrive()
-        For Each name In {"autorun.inf", "sysanti.exe", "cmd.exe"}
+    ' The second case is the common infected drive: an autorun.inf file alone.
+    <Theory>
+    <InlineData("autorun.inf", "sysanti.exe", "cmd.exe")>
+    <InlineData("autorun.inf")>
+    Public Sub StartImmunizesDrive(ParamArray files As String())
+        For Each name In files
             File.WriteAllText(_drive & name, "virus")
         Next
         Using form As New MainForm(), boxes As New MessageBoxCloser()
@@ -47,14 +50,7 @@ Public Class ImmunizeTests
 
     <Fact>
     Public Sub OldFilesOrFoldersThatCannotGoStopTheRun()
-        ' Files autorun.inf and sysanti.exe without cmd.exe are not deleted.
-        File.WriteAllText(_drive & "autorun.inf", "")
-        File.WriteAllText(_drive & "sysanti.exe", "")
-        AssertStepOneFails("无法删除磁盘中原有的autorun.inf、sysanti.exe、cmd.exe文件")
-
         ' Folders with content cannot be deleted without recursion.
-        File.Delete(_drive & "autorun.inf")
-        File.Delete(_drive & "sysanti.exe")
         For Each name In {"autorun.inf", "sysanti.exe", "cmd.exe"}
             Directory.CreateDirectory(_drive & name & "/inner")
         Next

@@ -48,13 +48,17 @@ Public Class MainFormTests
     Public Sub StartWithNoDriveShowsError()
         Using form As New MainForm(), boxes As New MessageBoxCloser()
             form.Show()
-            form.TextBox1.Text = "No errors."
+            For Each noDriver In {True, False}
+                ' False: as when a rescan has just emptied the list that an earlier scan had filled.
+                GetType(MainForm).GetField("NoDriver", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(form, noDriver)
+                form.TextBox1.Text = "No errors."
 
-            ClickStartAndWait(form)
+                ClickStartAndWait(form)
 
-            Assert.Equal(2, boxes.Captions.Count(Function(c) c = "Error:"))
-            Assert.Equal("无可用驱动器。", form.TextBox1.Text)
-            Assert.True(form.btnStart.Enabled)
+                Assert.Equal("无可用驱动器。", form.TextBox1.Text)
+                Assert.True(form.btnStart.Enabled)
+            Next
+            Assert.Equal(3, boxes.Captions.Count(Function(c) c = "Error:"))
         End Using
     End Sub
 
