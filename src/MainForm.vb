@@ -10,7 +10,7 @@ Public Class MainForm
 
 #Region " 初始化 "
 
-    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub MainForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         GetDriverlist()
         ' GetDriverlist (via the refresh thread) and _do set control properties from worker
         ' threads. This setting lets those calls run instead of throwing.
@@ -26,11 +26,11 @@ Public Class MainForm
 #End Region
 
 #Region " 界面效果 "
-    Private Sub PictureBox1_MouseEnter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRefresh.MouseEnter
+    Private Sub btnRefresh_MouseEnter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRefresh.MouseEnter
         btnRefresh.Image = My.Resources.refresh_enter
     End Sub
 
-    Private Sub PictureBox1_Click(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles btnRefresh.Click
+    Private Sub btnRefresh_Click(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles btnRefresh.Click
         ' Resets the four step labels to their idle text before a rescan, so no result from an
         ' earlier run stays visible.
         Label2.ForeColor = Color.Gray
@@ -47,15 +47,15 @@ Public Class MainForm
         t3.Start()
     End Sub
 
-    Private Sub PictureBox1_MouseUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles btnRefresh.MouseUp
+    Private Sub btnRefresh_MouseUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles btnRefresh.MouseUp
         btnRefresh.Image = My.Resources.refresh
     End Sub
 
-    Private Sub PictureBox1_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles btnRefresh.MouseDown
+    Private Sub btnRefresh_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles btnRefresh.MouseDown
         btnRefresh.Image = My.Resources.refresh_click
     End Sub
 
-    Private Sub PictureBox1_MouseLeave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRefresh.MouseLeave
+    Private Sub btnRefresh_MouseLeave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRefresh.MouseLeave
         btnRefresh.Image = My.Resources.refresh
     End Sub
 #End Region
