@@ -4,7 +4,7 @@ Imports System.IO
 Public Class MainForm
 
     ''' <summary>
-    ''' Set only by GetDriverlist. _do refuses to run while it is True.
+    ''' Set only by GetDriverlist. Immunize refuses to run while it is True.
     ''' </summary>
     Dim NoDriver As Boolean
 
@@ -12,7 +12,7 @@ Public Class MainForm
 
     Private Sub MainForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         GetDriverlist()
-        ' GetDriverlist (via the refresh thread) and _do set control properties from worker
+        ' GetDriverlist (via the refresh thread) and Immunize set control properties from worker
         ' threads. This setting lets those calls run instead of throwing.
         CheckForIllegalCrossThreadCalls = False
         Try
@@ -66,15 +66,15 @@ Public Class MainForm
         cbox_disklist.Enabled = False
         btnRefresh.Enabled = False
         cbox_disklist.Items.Clear()
-        Dim s = {"A:", "B:", "C:", "D:", "E:", "F:", "G:", "H:", "I:", "J:", "K:", "L:", "M:", "N:", "O:", "P:", "Q:", "R:", "S:", "T:", "U:", "V:", "W:", "X:", "Y:", "Z:"}
+        Dim letters = {"A:", "B:", "C:", "D:", "E:", "F:", "G:", "H:", "I:", "J:", "K:", "L:", "M:", "N:", "O:", "P:", "Q:", "R:", "S:", "T:", "U:", "V:", "W:", "X:", "Y:", "Z:"}
 
         Try
             For i As Integer = 0 To 25
                 ' And does not short-circuit, so both properties are always read. A letter with no
                 ' drive simply fails the test. An exception ends the whole scan, so later letters
                 ' are not listed.
-                If My.Computer.FileSystem.GetDriveInfo(s(i)).DriveType = IO.DriveType.Removable And My.Computer.FileSystem.GetDriveInfo(s(i)).IsReady = True Then
-                    cbox_disklist.Items.Add(s(i) & "\")
+                If My.Computer.FileSystem.GetDriveInfo(letters(i)).DriveType = IO.DriveType.Removable And My.Computer.FileSystem.GetDriveInfo(letters(i)).IsReady = True Then
+                    cbox_disklist.Items.Add(letters(i) & "\")
                 End If
             Next
         Catch ex As Exception
@@ -97,7 +97,7 @@ Public Class MainForm
     End Sub
 
     Private Sub btnStart_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnStart.Click
-        Dim t As New Threading.Thread(AddressOf _do)
+        Dim t As New Threading.Thread(AddressOf Immunize)
         t.Start()
     End Sub
 
@@ -123,7 +123,7 @@ Public Class MainForm
     ''' Runs on a worker thread started by btnStart. Every exit path below sets btnStart.Enabled
     ''' back to True, so any new early exit must do the same or the button stays disabled.
     ''' </summary>
-    Private Sub _do()
+    Private Sub Immunize()
         '使按钮不可用，防止重复执行
         btnStart.Enabled = False
 
@@ -146,12 +146,12 @@ Public Class MainForm
         End If
 
         '开始部分 ：获取盘符
-        Dim w As String = Nothing
+        Dim drive As String = Nothing
         Try
-            w = cbox_disklist.SelectedItem.ToString()
+            drive = cbox_disklist.SelectedItem.ToString()
 
             '如果驱动器格式不是NTFS，则警告用户
-            If My.Computer.FileSystem.GetDriveInfo(w).DriveFormat <> "NTFS" Then
+            If My.Computer.FileSystem.GetDriveInfo(drive).DriveFormat <> "NTFS" Then
                 MessageBox.Show("请注意：" + vbCrLf + "您的驱动器文件系统不是NTFS，这将使其他软件可能有删除、更改免疫文件夹的权限！", "警告", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             End If
         Catch ex As Exception
@@ -168,13 +168,13 @@ Public Class MainForm
         Label2.Text = "→ 检查原有文件"
         Label2.ForeColor = Color.Blue
 
-        ' w is the combo item, such as "E:\", so w & "autorun.inf" gives "E:\autorun.inf". The
-        ' three files are deleted when any of them exists: File.Delete passes over a missing one.
-        If File.Exists(w & "autorun.inf") Or File.Exists(w & "sysanti.exe") Or File.Exists(w & "cmd.exe") Then
+        ' drive is the combo item, such as "E:\", so drive & "autorun.inf" gives "E:\autorun.inf".
+        ' The three files are deleted when any of them exists: File.Delete passes over a missing one.
+        If File.Exists(drive & "autorun.inf") Or File.Exists(drive & "sysanti.exe") Or File.Exists(drive & "cmd.exe") Then
             Try
-                File.Delete(w & "autorun.inf")
-                File.Delete(w & "sysanti.exe")
-                File.Delete(w & "cmd.exe")
+                File.Delete(drive & "autorun.inf")
+                File.Delete(drive & "sysanti.exe")
+                File.Delete(drive & "cmd.exe")
             Catch ex As Exception
                 Label2.Text = "X 检查原有文件"
                 Label2.ForeColor = Color.Red
@@ -187,7 +187,7 @@ Public Class MainForm
         ' Reached with both names still present as files only when something made them again after
         ' the delete above. The run stops here because CreateDirectory fails when a file of the
         ' same name exists.
-        If File.Exists(w & "autorun.inf") And File.Exists(w & "sysanti.exe") Then
+        If File.Exists(drive & "autorun.inf") And File.Exists(drive & "sysanti.exe") Then
             Label2.Text = "X 检查原有文件"
             Label2.ForeColor = Color.Red
             TextBox1.Text = "无法删除磁盘中原有的autorun.inf、sysanti.exe、cmd.exe文件，可能已经被其他程序处理过或被重建、磁盘无法读取。"
@@ -196,13 +196,13 @@ Public Class MainForm
             Exit Sub
         End If
 
-        If Directory.Exists(w & "autorun.inf") And Directory.Exists(w & "sysanti.exe") And Directory.Exists(w & "cmd.exe") Then
+        If Directory.Exists(drive & "autorun.inf") And Directory.Exists(drive & "sysanti.exe") And Directory.Exists(drive & "cmd.exe") Then
             Try
                 ' Directory.Delete without recursion throws when the folder has any content, and
                 ' the Catch handles that.
-                Directory.Delete(w & "autorun.inf")
-                Directory.Delete(w & "sysanti.exe")
-                Directory.Delete(w & "cmd.exe")
+                Directory.Delete(drive & "autorun.inf")
+                Directory.Delete(drive & "sysanti.exe")
+                Directory.Delete(drive & "cmd.exe")
             Catch ex As Exception
                 Label2.Text = "X 检查原有文件"
                 Label2.ForeColor = Color.Red
@@ -212,7 +212,7 @@ Public Class MainForm
                 Exit Sub
             End Try
         End If
-        If Directory.Exists(w & "autorun.inf") And Directory.Exists(w & "sysanti.exe") Then
+        If Directory.Exists(drive & "autorun.inf") And Directory.Exists(drive & "sysanti.exe") Then
             Label2.Text = "X 检查原有文件"
             Label2.ForeColor = Color.Red
             TextBox1.Text = "无法删除磁盘中原有的autorun.inf、sysanti.exe、cmd.exe目录，可能已经被其他程序处理过或被重建、磁盘无法读取。"
@@ -227,9 +227,9 @@ Public Class MainForm
         Label3.Text = "→ 创建文件夹"
         Label3.ForeColor = Color.Blue
         Try
-            Directory.CreateDirectory(w & "\autorun.inf")
-            Directory.CreateDirectory(w & "\SysAnti.exe")
-            Directory.CreateDirectory(w & "\cmd.exe")
+            Directory.CreateDirectory(drive & "\autorun.inf")
+            Directory.CreateDirectory(drive & "\SysAnti.exe")
+            Directory.CreateDirectory(drive & "\cmd.exe")
         Catch ex3 As Exception
             Label3.Text = "X 创建文件夹"
             Label3.ForeColor = Color.Red
@@ -251,42 +251,42 @@ Public Class MainForm
             ' them cannot be removed. Each md is waited for, so the subfolders exist before cacls
             ' below takes all rights away; cacls is not waited for. The Catch only sees launch
             ' failures, not md or cacls errors.
-            p1.StartInfo.Arguments = " /c md " & w & "\autorun.inf\undel...\ "
+            p1.StartInfo.Arguments = " /c md " & drive & "\autorun.inf\undel...\ "
             p1.StartInfo.FileName = "cmd.exe"
             p1.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
             p1.Start()
             p1.WaitForExit()
 
             Dim p2 As New Process()
-            p2.StartInfo.Arguments = " /c md " & w & "\autorun.inf\nul\ "
+            p2.StartInfo.Arguments = " /c md " & drive & "\autorun.inf\nul\ "
             p2.StartInfo.FileName = "cmd.exe"
             p2.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
             p2.Start()
             p2.WaitForExit()
 
             Dim p3 As New Process()
-            p3.StartInfo.Arguments = " /c md " & w & "\SysAnti.exe\undel...\ "
+            p3.StartInfo.Arguments = " /c md " & drive & "\SysAnti.exe\undel...\ "
             p3.StartInfo.FileName = "cmd.exe"
             p3.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
             p3.Start()
             p3.WaitForExit()
 
             Dim p4 As New Process()
-            p4.StartInfo.Arguments = " /c md " & w & "\SysAnti.exe\nul\ "
+            p4.StartInfo.Arguments = " /c md " & drive & "\SysAnti.exe\nul\ "
             p4.StartInfo.FileName = "cmd.exe"
             p4.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
             p4.Start()
             p4.WaitForExit()
 
             Dim p5 As New Process()
-            p5.StartInfo.Arguments = " /c md " & w & "\cmd.exe\undel...\ "
+            p5.StartInfo.Arguments = " /c md " & drive & "\cmd.exe\undel...\ "
             p5.StartInfo.FileName = "cmd.exe"
             p5.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
             p5.Start()
             p5.WaitForExit()
 
             Dim p6 As New Process()
-            p6.StartInfo.Arguments = " /c md " & w & "\cmd.exe\nul\ "
+            p6.StartInfo.Arguments = " /c md " & drive & "\cmd.exe\nul\ "
             p6.StartInfo.FileName = "cmd.exe"
             p6.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
             p6.Start()
@@ -296,19 +296,19 @@ Public Class MainForm
             ' cacls /P replaces the folder's access list so Everyone gets no access. echo y
             ' answers its confirmation prompt. The NTFS warning above exists because this only
             ' takes effect on NTFS.
-            p7.StartInfo.Arguments = " /c echo y|cacls " & w & "SysAnti.exe " & " /P Everyone:N "
+            p7.StartInfo.Arguments = " /c echo y|cacls " & drive & "SysAnti.exe " & " /P Everyone:N "
             p7.StartInfo.FileName = "cmd.exe"
             p7.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
             p7.Start()
 
             Dim p8 As New Process()
-            p8.StartInfo.Arguments = " /c echo y|cacls " & w & "autorun.inf " & " /P Everyone:N "
+            p8.StartInfo.Arguments = " /c echo y|cacls " & drive & "autorun.inf " & " /P Everyone:N "
             p8.StartInfo.FileName = "cmd.exe"
             p8.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
             p8.Start()
 
             Dim p9 As New Process()
-            p9.StartInfo.Arguments = " /c echo y|cacls " & w & "cmd.exe " & " /P Everyone:N "
+            p9.StartInfo.Arguments = " /c echo y|cacls " & drive & "cmd.exe " & " /P Everyone:N "
             p9.StartInfo.FileName = "cmd.exe"
             p9.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
             p9.Start()
@@ -328,17 +328,17 @@ Public Class MainForm
         '属性部分
         Try
             '文件属性
-            File.SetAttributes(w & "\autorun.inf", FileAttributes.ReadOnly)
+            File.SetAttributes(drive & "\autorun.inf", FileAttributes.ReadOnly)
             ' The line above replaced all earlier attributes with ReadOnly. System and Hidden are
             ' then added with Or, so each folder ends as ReadOnly, System and Hidden.
-            File.SetAttributes(w & "\autorun.inf", File.GetAttributes(w & "\autorun.inf") Or FileAttributes.System)
-            File.SetAttributes(w & "\autorun.inf", File.GetAttributes(w & "\autorun.inf") Or FileAttributes.Hidden)
-            File.SetAttributes(w & "\SysAnti.exe", FileAttributes.ReadOnly)
-            File.SetAttributes(w & "\SysAnti.exe", File.GetAttributes(w & "\SysAnti.exe") Or FileAttributes.System)
-            File.SetAttributes(w & "\SysAnti.exe", File.GetAttributes(w & "\SysAnti.exe") Or FileAttributes.Hidden)
-            File.SetAttributes(w & "\cmd.exe", FileAttributes.ReadOnly)
-            File.SetAttributes(w & "\cmd.exe", File.GetAttributes(w & "\cmd.exe") Or FileAttributes.System)
-            File.SetAttributes(w & "\cmd.exe", File.GetAttributes(w & "\cmd.exe") Or FileAttributes.Hidden)
+            File.SetAttributes(drive & "\autorun.inf", File.GetAttributes(drive & "\autorun.inf") Or FileAttributes.System)
+            File.SetAttributes(drive & "\autorun.inf", File.GetAttributes(drive & "\autorun.inf") Or FileAttributes.Hidden)
+            File.SetAttributes(drive & "\SysAnti.exe", FileAttributes.ReadOnly)
+            File.SetAttributes(drive & "\SysAnti.exe", File.GetAttributes(drive & "\SysAnti.exe") Or FileAttributes.System)
+            File.SetAttributes(drive & "\SysAnti.exe", File.GetAttributes(drive & "\SysAnti.exe") Or FileAttributes.Hidden)
+            File.SetAttributes(drive & "\cmd.exe", FileAttributes.ReadOnly)
+            File.SetAttributes(drive & "\cmd.exe", File.GetAttributes(drive & "\cmd.exe") Or FileAttributes.System)
+            File.SetAttributes(drive & "\cmd.exe", File.GetAttributes(drive & "\cmd.exe") Or FileAttributes.Hidden)
         Catch ex6 As Exception
             Label5.Text = "X 属性处理"
             Label5.ForeColor = Color.Red
