@@ -4,15 +4,15 @@ Imports System.IO
 Public Class MainForm
 
     ''' <summary>
-    ''' Set only by GetDriverlist. Immunize refuses to run while it is True.
+    ''' Set only by GetDriveList. Immunize refuses to run while it is True.
     ''' </summary>
-    Dim NoDriver As Boolean
+    Dim NoDrive As Boolean
 
 #Region " 初始化 "
 
     Private Sub MainForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        GetDriverlist()
-        ' GetDriverlist (via the refresh thread) and Immunize set control properties from worker
+        GetDriveList()
+        ' GetDriveList (via the refresh thread) and Immunize set control properties from worker
         ' threads. This setting lets those calls run instead of throwing.
         CheckForIllegalCrossThreadCalls = False
         Try
@@ -43,7 +43,7 @@ Public Class MainForm
         Label5.Text = "- 属性处理"
         hiddenerrors()
 
-        Dim t3 As New Thread(AddressOf GetDriverlist)
+        Dim t3 As New Thread(AddressOf GetDriveList)
         t3.Start()
     End Sub
 
@@ -61,7 +61,7 @@ Public Class MainForm
 #End Region
 
 #Region " 刷新可用驱动器列表 "
-    Private Sub GetDriverlist()
+    Private Sub GetDriveList()
         ' Locked during the scan so the user cannot pick or refresh from a half-built list.
         cbox_disklist.Enabled = False
         btnRefresh.Enabled = False
@@ -85,12 +85,12 @@ Public Class MainForm
             ' On an empty list this throws, and the Catch treats that as "no removable drive".
             cbox_disklist.SelectedIndex = 0
             cbox_disklist.Enabled = True
-            NoDriver = False
+            NoDrive = False
         Catch ex2 As Exception
             MessageBox.Show("No removable driver ready to use.", "Error:", MessageBoxButtons.OK, MessageBoxIcon.Error)
             TextBox1.Text = "无可用驱动器。"
             showerrors()
-            NoDriver = True
+            NoDrive = True
         End Try
 
         btnRefresh.Enabled = True
@@ -137,7 +137,7 @@ Public Class MainForm
         Label5.ForeColor = Color.Gray
         Label5.Text = "- 属性处理"
         hiddenerrors()
-        If NoDriver Then
+        If NoDrive Then
             MessageBox.Show("No removable driver ready to use.", "Error:", MessageBoxButtons.OK, MessageBoxIcon.Error)
             TextBox1.Text = "无可用驱动器。"
             showerrors()

@@ -15,7 +15,7 @@ Public Class ImmunizeTests
         form.Show()
         form.cbox_disklist.Items.Add(_drive)
         form.cbox_disklist.SelectedIndex = 0
-        GetType(MainForm).GetField("NoDriver", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(form, False)
+        GetType(MainForm).GetField("NoDrive", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(form, False)
         form.TextBox1.Text = "No errors."
         ClickStartAndWait(form)
     End Sub

@@ -48,9 +48,9 @@ Public Class MainFormTests
     Public Sub StartWithNoDriveShowsError()
         Using form As New MainForm(), boxes As New MessageBoxCloser()
             form.Show()
-            For Each noDriver In {True, False}
+            For Each noDrive In {True, False}
                 ' False: as when a rescan has just emptied the list that an earlier scan had filled.
-                GetType(MainForm).GetField("NoDriver", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(form, noDriver)
+                GetType(MainForm).GetField("NoDrive", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(form, noDrive)
                 form.TextBox1.Text = "No errors."
 
                 ClickStartAndWait(form)
