@@ -43,8 +43,8 @@ Public Class MainForm
         Label5.Text = "- 属性处理"
         hiddenerrors()
 
-        Dim t3 As New Thread(AddressOf GetDriveList)
-        t3.Start()
+        Dim t As New Thread(AddressOf GetDriveList)
+        t.Start()
     End Sub
 
     Private Sub btnRefresh_MouseUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles btnRefresh.MouseUp
@@ -86,7 +86,7 @@ Public Class MainForm
             cbox_disklist.SelectedIndex = 0
             cbox_disklist.Enabled = True
             NoDrive = False
-        Catch ex2 As Exception
+        Catch ex As Exception
             MessageBox.Show("No removable driver ready to use.", "Error:", MessageBoxButtons.OK, MessageBoxIcon.Error)
             TextBox1.Text = "无可用驱动器。"
             showerrors()
@@ -97,7 +97,7 @@ Public Class MainForm
     End Sub
 
     Private Sub btnStart_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnStart.Click
-        Dim t As New Threading.Thread(AddressOf Immunize)
+        Dim t As New Thread(AddressOf Immunize)
         t.Start()
     End Sub
 
@@ -230,7 +230,7 @@ Public Class MainForm
             Directory.CreateDirectory(drive & "\autorun.inf")
             Directory.CreateDirectory(drive & "\SysAnti.exe")
             Directory.CreateDirectory(drive & "\cmd.exe")
-        Catch ex3 As Exception
+        Catch ex As Exception
             Label3.Text = "X 创建文件夹"
             Label3.ForeColor = Color.Red
             TextBox1.Text = "无法创建磁盘autorun.inf、sysanti.exe、cmd.exe目录，可能系统已经被感染或磁盘无法写入。"
@@ -339,7 +339,7 @@ Public Class MainForm
             File.SetAttributes(drive & "\cmd.exe", FileAttributes.ReadOnly)
             File.SetAttributes(drive & "\cmd.exe", File.GetAttributes(drive & "\cmd.exe") Or FileAttributes.System)
             File.SetAttributes(drive & "\cmd.exe", File.GetAttributes(drive & "\cmd.exe") Or FileAttributes.Hidden)
-        Catch ex6 As Exception
+        Catch ex As Exception
             Label5.Text = "X 属性处理"
             Label5.ForeColor = Color.Red
             TextBox1.Text = "无法设置autorun.inf、sysanti.exe目录属性，可能系统已经被感染或磁盘无法写入。"
